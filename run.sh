@@ -13,12 +13,17 @@ if [ -z "$DISPLAY" ]; then
     sleep 2
 fi
 
+kernel32() { gcc -shared -fPIC -o "$1/libkernel32.so" "$root/stubs/kernel32.c" -ldl; }
+
 if [ "$1" = test ]; then
     dotnet build "$root/tests/Tests.vbproj"
+    kernel32 "$out"
+    kernel32 "$root/tests/bin/Debug/net48"
     cd "$root/tests/bin/Debug/net48"
-    mono "$runner" Tests.dll
+    mono "$runner" Tests.dll -noshadow
 else
     [ -f "$out/Setup.exe" ] || dotnet build "$root/src/Setup.vbproj"
+    [ -f "$out/libkernel32.so" ] || kernel32 "$out"
     cd "$out"
-    mono Setup.exe
+    MONO_IOMAP=all LD_PRELOAD="$out/libkernel32.so" mono Setup.exe
 fi
