@@ -149,7 +149,7 @@ typedef struct { char **lines; size_t count; } Profile;
 static void trim(const char *s, size_t n, const char **start, size_t *len)
 {
     while (n > 0 && (*s == ' ' || *s == '\t')) { s++; n--; }
-    while (n > 0 && (s[n - 1] == ' ' || s[n - 1] == '\t' || s[n - 1] == '\r')) n--;
+    while (n > 0 && (s[n - 1] == ' ' || s[n - 1] == '\t')) n--;
     *start = s;
     *len = n;
 }
