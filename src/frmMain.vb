@@ -444,6 +444,7 @@ GRESKA:
 
     Private Sub Download(RemoteURL As String, FileName As String, Putanja As String)
         If FILEEXIST(FileName, Putanja) = True Then Exit Sub
+        On Error GoTo GRESKA
         Using client As New WebClient
             client.Credentials = CredentialCache.DefaultCredentials
             client.DownloadFile(RemoteURL, FileName)
@@ -459,6 +460,11 @@ GRESKA:
         Else
             ProgressBar1.Value = ProgressBar1.Value + 5.2631578947368425
         End If
+        Exit Sub
+
+GRESKA:
+        MsgBox("Preuzimanje datoteke nije uspjelo:" & vbCrLf & RemoteURL & vbCrLf & Err.Description & vbCrLf & "Provjerite vezu sa internetom i ponovo pokrenite setup.exe", vbExclamation)
+        End
     End Sub
 
 

@@ -3,11 +3,11 @@
  * - WritePrivateProfileString and GetPrivateProfileString, as IniFile (src/IniFile.vb) declares
  *   them: Mono loads this file as libkernel32.so from beside the exe for `Lib "kernel32"`.
  * - Windows paths: loaded with LD_PRELOAD, it turns `\` into `/` in the paths that Mono hands to
- *   the C library's open, stat, lstat, mkdir, access and opendir, and its mkdir makes missing
- *   parents as CreateDirectory does. `C:\Program Files (x86)\...` so lands under a `C:` folder in
- *   the working folder, where FileStream writes under MONO_IOMAP=all. A name that is not there
- *   is looked for again without regard to case, as Windows does. The profile calls open their
- *   file through the same mapping.
+ *   the C library's open, stat, lstat, mkdir, access, opendir and unlink, and its mkdir makes
+ *   missing parents as CreateDirectory does. `C:\Program Files (x86)\...` so lands under a `C:`
+ *   folder in the working folder, where FileStream writes under MONO_IOMAP=all. A name that is
+ *   not there is looked for again without regard to case, as Windows does. The profile calls open
+ *   their file through the same mapping.
  *
  * Build: gcc -shared -fPIC -o libkernel32.so kernel32.c -ldl
  */
@@ -34,6 +34,7 @@ static int (*real_lstat)(const char *, struct stat *);
 static int (*real_access)(const char *, int);
 static DIR *(*real_opendir)(const char *);
 static int (*real_mkdir)(const char *, mode_t);
+static int (*real_unlink)(const char *);
 
 static void init(void)
 {
@@ -43,6 +44,7 @@ static void init(void)
     real_access = dlsym(RTLD_NEXT, "access");
     real_opendir = dlsym(RTLD_NEXT, "opendir");
     real_mkdir = dlsym(RTLD_NEXT, "mkdir");
+    real_unlink = dlsym(RTLD_NEXT, "unlink");
     real_open = dlsym(RTLD_NEXT, "open");
 }
 
@@ -120,6 +122,8 @@ int lstat(const char *path, struct stat *st) { CALL(int, -1, real_lstat(path, st
 int access(const char *path, int mode) { CALL(int, -1, real_access(path, mode)); }
 
 DIR *opendir(const char *path) { CALL(DIR *, NULL, real_opendir(path)); }
+
+int unlink(const char *path) { CALL(int, -1, real_unlink(path)); }
 
 /* mkdir, and where a parent is missing, each missing parent in turn as CreateDirectory does. */
 int mkdir(const char *path, mode_t mode)

@@ -87,4 +87,18 @@ Public Class InstallTests
         Assert.False(File.Exists(Path.Combine(Installed, "updater.exe")))
         Assert.False(File.Exists(Path.Combine(Installed, "fikpro.ini")))
     End Sub
+
+    <Fact>
+    Public Sub SaysSoAndEndsWhereAFileIsMissingOnTheServer()
+        Dim served = Path.Combine(Root, "stubs/vendor/fikpro/dlls/Interop.JRO.dll")
+        File.Move(served, Path.Combine(Home, "Interop.JRO.dll"))
+        Try
+            Install()
+        Finally
+            File.Move(Path.Combine(Home, "Interop.JRO.dll"), served)
+        End Try
+        Assert.True(File.Exists(Path.Combine(Installed, "dlls/Interop.DAO.dll")))
+        Assert.False(File.Exists(Path.Combine(Installed, "dlls/Interop.JRO.dll")))
+        Assert.False(File.Exists(Path.Combine(Installed, "fikpro.ini")))
+    End Sub
 End Class
