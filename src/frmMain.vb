@@ -496,7 +496,7 @@ GRESKA:
             objLink.Save()
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
@@ -533,12 +533,13 @@ GRESKA:
                 Key = ParentKey.CreateSubKey(SubKeyName)
             End If
             Key.SetValue(ValueName, Value)
+            Key.Close()
             WriteToRegistry = True
         Catch ex As Exception
             WriteToRegistry = False
         End Try
 
-        Return True
+        Return WriteToRegistry
     End Function
 
     Private Sub Config()
