@@ -9,8 +9,7 @@ Public Class frmMain
 
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
        
-        Dim aa As Boolean
-        aa = WriteToRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", "C:\Program Files (x86)\Mitero\FikPro\FIKPRO.exe", "~ RUNASADMIN WINXPSP3")
+        WriteToRegistry(Microsoft.Win32.RegistryHive.CurrentUser, "Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", "C:\Program Files (x86)\Mitero\FikPro\FIKPRO.exe", "~ RUNASADMIN WINXPSP3")
 
 
         TextBox2.Text = "C:\Program Files (x86)\Mitero\FikPro\"
