@@ -32,8 +32,7 @@ Public Class frmMain
 
     Private Sub Button1_Click(sender As Object, e As EventArgs)
         On Error GoTo GreskaResume
-        Dim fbd As DialogResult = FolderBrowserDialog1.ShowDialog()
-        If fbd = Windows.Forms.DialogResult.OK Then TextBox2.Text = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then TextBox2.Text = FolderBrowserDialog1.SelectedPath
 
 GreskaResume:
         Exit Sub
@@ -60,8 +59,7 @@ GreskaResume:
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         On Error GoTo GreskaResume
-        Dim fbd As DialogResult = FolderBrowserDialog1.ShowDialog()
-        If fbd = Windows.Forms.DialogResult.OK Then TextBox3.Text = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then TextBox3.Text = FolderBrowserDialog1.SelectedPath
 
 GreskaResume:
         Exit Sub
