@@ -42,14 +42,12 @@ GreskaResume:
 
     End Sub
 
-    Private Function FILEEXIST(FileNameA As String, Path As String) As Integer
+    Private Function FILEEXIST(FileName As String, Path As String) As Boolean
 
-        Dim FileName As String = FileNameA
-        Dim P1 As String = Path
         Dim ShortFileName As String
         Dim ShortPath As String
         ShortFileName = System.IO.Path.GetFileName(FileName)
-        ShortPath = System.IO.Path.Combine(P1, ShortFileName)
+        ShortPath = System.IO.Path.Combine(Path, ShortFileName)
         If File.Exists(ShortPath) Then
             Return True
         Else
