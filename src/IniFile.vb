@@ -14,7 +14,7 @@ Public Class IniFile
 ByVal sKey As String, ByVal sValue As String, ByVal sFilePath As String) As Long
 
     Private Declare Function GetPrivateProfileString Lib "kernel32" (ByVal sSection As String,
-            ByVal sKey As String, ByVal sDefinition As String, ByVal sReturnValue As StringBuilder,
+            ByVal sKey As String, ByVal sDefault As String, ByVal sReturnValue As StringBuilder,
             ByVal iSize As Integer, ByVal sFilePath As String) As Integer
 
     Public Sub New(ByVal INIPath As String)
@@ -39,8 +39,8 @@ ByVal sKey As String, ByVal sValue As String, ByVal sFilePath As String) As Long
         ' Values longer than 254 characters come back cut short, because the 255 includes the
         ' terminating null. A missing section or key reads back as the empty default.
         Dim sTemp As New StringBuilder(255)
-        Dim r As Integer = GetPrivateProfileString(sSection, sKey, "",
-                                                   sTemp, 255, sPath)
+        GetPrivateProfileString(sSection, sKey, "",
+                                sTemp, 255, sPath)
         Return sTemp.ToString
 
     End Function
